@@ -65,6 +65,7 @@ case "$1" in
         echo "Web service: http://localhost:8080/VFP/VitalFactorsPortalWS.asmx"
         wait ;;
     test)
+        cp tests/site/NoUrl.aspx "$SITE/"
         start_servers
         dotnet test VitalFactorsPortal.sln --no-build ;;
 esac

@@ -118,6 +118,7 @@ Public Class VitalFactors
                    lblValidUser.Text = "Yes"
                    'Load UI For SUb
                    ctlUI = CType(Page.LoadControl(_userControlPath), VitalFactorsUI)
+                   ctlUI.WS_URL = _wsURL
                    ' Added so the control takes part in the page lifecycle; RenderWebPart renders
                    ' it by hand.
                    Me.Controls.Add(ctlUI)

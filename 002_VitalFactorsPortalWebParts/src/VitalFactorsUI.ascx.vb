@@ -123,6 +123,7 @@ Public Class VitalFactorsUI
         Try
 
             ws = New VitalFactorsPortalWS.VitalFactorsPortalWS()
+            ws.Url = WS_URL
 
             ' On initial Pageload bind the drop down with latest Month-year dataset from Vital Factors
             ' and assign the selected index to the latest month-year. This index selection will be used 
