@@ -255,6 +255,7 @@ Public Class VitalFactors
                    lblValidUser.Text = "Yes"
                    'Load UI For SUb
                    ctlUI = CType(Page.LoadControl(_userControlPath), VitalFactors2UI)
+                   ctlUI.WS_URL = _wsURL
                    Me.Controls.Add(ctlUI)
                Else
                    lblValidUser.Text = "No"

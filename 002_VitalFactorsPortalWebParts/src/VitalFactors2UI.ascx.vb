@@ -102,6 +102,7 @@ Public Class VitalFactors2UI
         Try
 
             Dim vitalFactorsWS As New VitalFactorsPortalWS.VitalFactorsPortalWS
+            vitalFactorsWS.Url = WS_URL
             Dim monthAndYear As DataSet
             Dim i As Integer
             ' The list is only filled on first load. On postback it comes back from view state
@@ -229,6 +230,7 @@ Public Class VitalFactors2UI
             If vitalFactorsCount <> 0 Then
                 grdVitalFactors.DataSource = ds.Tables("VitalFactors")
                 grdVitalFactors.DataBind()
+                Format_Grid()
             Else
                 Me.ddlDateSelector.Visible = False
                 lblMessage.Text = "There is no vital factor data available for Division(s) " + divisionString + "."

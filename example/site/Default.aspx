@@ -6,6 +6,7 @@
 <body>
 <form runat="server">
 <vf:VitalFactors id="VitalFactors1" runat="server" WS_URL="http://localhost:8080/VFP/VitalFactorsPortalWS.asmx" />
+<vf:VitalFactors2 id="VitalFactors2Part" runat="server" WS_URL="http://localhost:8080/VFP/VitalFactorsPortalWS.asmx" />
 </form>
 </body>
 </html>
