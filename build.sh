@@ -46,6 +46,7 @@ CONF
     nginx -p "$RUN" -c "$RUN/nginx.conf" -g "daemon off;" &
     NGINX=$!
     trap stop_servers EXIT
+    trap "exit 130" INT TERM
     for i in $(seq 60); do
         curl -sf -o /dev/null "http://localhost:8080/VFP/VitalFactorsPortalWS.asmx" && return
         sleep 1
