@@ -2,10 +2,11 @@
 Imports Xunit
 
 Public Class VitalFactorsTests
+    Private Const GridId As String = "VitalFactors1_ctl01_grdVitalFactors"
     Private ReadOnly browser As New Browser
 
     Private Function Rows() As String()
-        Return browser.Grid("VitalFactors1_ctl01_grdVitalFactors").Select(Function(r) r(1) & " " & r(2)).ToArray()
+        Return browser.Grid(GridId).Select(Function(r) r(1) & " " & r(2)).ToArray()
     End Function
 
     <Fact> Public Sub ShowsTheUsersDivisionsForTheLatestPeriod()
@@ -14,7 +15,7 @@ Public Class VitalFactorsTests
         Assert.Contains("<option value=""YTD - 2005"">", browser.Html)
         Assert.Equal("FEB - 2005", browser.SelectedOption())
         Assert.Equal({"Atlanta Goal", "Atlanta Actual", "Boston Goal", "Boston Actual"}, Rows())
-        Dim grid = browser.Grid("VitalFactors1_ctl01_grdVitalFactors")
+        Dim grid = browser.Grid(GridId)
         Assert.Equal({"<img src=""/_layouts/images/BLANK.ICO"" />", "<img src=""/_layouts/images/FACE03.JPG"" />"}, {grid(0)(0), grid(1)(0)})
         Assert.Equal("N/A", grid(1)(7))
         Assert.DoesNotContain("Show Goals", browser.Html)
@@ -26,20 +27,21 @@ Public Class VitalFactorsTests
         browser.PostBack(dropDown, dropDown, "JAN - 2005")
         Assert.Equal("JAN - 2005", browser.SelectedOption())
         Assert.Equal({"Atlanta Goal", "Atlanta Actual", "Boston Goal", "Boston Actual"}, Rows())
-        Assert.Equal("61@Tomato", browser.Grid("VitalFactors1_ctl01_grdVitalFactors")(1)(3))
+        Assert.Equal("61@Tomato", browser.Grid(GridId)(1)(3))
     End Sub
 
     <Fact> Public Sub SortingDropsGoalsAndTogglesDirectionUntilShowGoals()
         browser.Open("?login=jsmith")
         browser.PostBack(browser.SortTarget("YTD_Monthly"))
         Assert.Equal({"Boston Actual", "Atlanta Actual"}, Rows())
-        Assert.Equal({"120", "N/A"}, {browser.Grid("VitalFactors1_ctl01_grdVitalFactors")(0)(3), browser.Grid("VitalFactors1_ctl01_grdVitalFactors")(1)(7)})
+        Dim sorted = browser.Grid(GridId)
+        Assert.Equal({"120", "N/A"}, {sorted(0)(3), sorted(1)(7)})
         Assert.Contains("value=""Show Goals""", browser.Html)
         browser.PostBack(browser.SortTarget("YTD_Monthly"))
         Assert.Equal({"Atlanta Actual", "Boston Actual"}, Rows())
         browser.PostBack("", browser.ControlName("btnShowGoals"), "Show Goals")
         Assert.Equal({"Atlanta Goal", "Atlanta Actual", "Boston Goal", "Boston Actual"}, Rows())
-        Assert.Equal("95@LightGreen", browser.Grid("VitalFactors1_ctl01_grdVitalFactors")(1)(3))
+        Assert.Equal("95@LightGreen", browser.Grid(GridId)(1)(3))
         Assert.DoesNotContain("Show Goals", browser.Html)
     End Sub
 
@@ -64,7 +66,7 @@ Public Class VitalFactorsTests
     ''' <summary>FEB 2005: Atlanta's actual row is grid row 1, Boston's row 3; cell k is data column k - 1.</summary>
     <Fact> Public Sub ColoursActualCellsAgainstTheirGoals()
         browser.Open("?login=jsmith")
-        Dim grid = browser.Grid("VitalFactors1_ctl01_grdVitalFactors")
+        Dim grid = browser.Grid(GridId)
         ' Percentage bands: 95 and 90 green, 80 and 70 khaki, 50 tomato; "92%" strips its sign.
         Assert.Equal({"95@LightGreen", "80@Khaki", "50@Tomato", "45@LightGreen", "7@Khaki", "92%@LightGreen"}, {grid(1)(3), grid(1)(4), grid(1)(5), grid(1)(8), grid(1)(9), grid(1)(11)})
         ' A zero goal counts as 1, so an actual 0 is 0 per cent.
