@@ -179,13 +179,13 @@ Public Class VitalFactors2UI
                 divisionString = Mid(divisionString, 1, Len(divisionString) - 1)
             End If
 
-            ' Marks the rows whose first column appears in the comma-joined division list, so the
-            ' loop below can drop the others. If the user has no divisions, the list stays
-            ' Nothing, InStr returns 0, and every row is dropped.
+            ' Marks the rows whose first column is an entry of the comma-joined division list, so
+            ' the loop below can drop the others. If the user has no divisions, the list stays
+            ' Nothing, no named row matches, and every row is dropped.
             For i = 0 To ds.Tables("VitalFactors").Rows.Count - 1
                 Dim str As String = ds.Tables("VitalFactors").Rows(i).Item(0)
 
-                If InStr(divisionString, str) > 0 Then
+                If InStr("," & divisionString & ",", "," & str & ",") > 0 Then
                     ds.Tables("VitalFactors").Rows(i).Item(0) = "*" & ds.Tables("VitalFactors").Rows(i).Item(0)
                 End If
             Next
@@ -232,7 +232,7 @@ Public Class VitalFactors2UI
                 grdVitalFactors.DataBind()
                 Format_Grid()
             Else
-                Me.ddlDateSelector.Visible = False
+                Me.ddlDateSelector.Visible = (divisionString <> "")
                 lblMessage.Text = "There is no vital factor data available for Division(s) " + divisionString + "."
                 Controls.Add(lblMessage)
             End If

@@ -218,11 +218,10 @@ Public Class VitalFactorsUI
             ' survives the second pass whether or not it matched.
             For i = 0 To dsVitalFactors.Tables("VitalFactors").Rows.Count - 1
                 vf = dsVitalFactors.Tables("VitalFactors").Rows(i).Item(0)
-                ' InStr matches text, not whole list entries. A column-0 value that occurs
-                ' anywhere inside the comma-joined list is kept, so a short value can match
-                ' part of a longer division name. With no divisions, sDivision is Nothing,
-                ' InStr returns 0 and every row is dropped.
-                If InStr(sDivision, vf) > 0 Then
+                ' Commas around both sides make InStr match whole list entries only, so a short
+                ' value does not match part of a longer division name. With no divisions the
+                ' list is ",,", which no named row matches, and every row is dropped.
+                If InStr("," & sDivision & ",", "," & vf & ",") > 0 Then
                     dsVitalFactors.Tables("VitalFactors").Rows(i).Item(0) = "*" & dsVitalFactors.Tables("VitalFactors").Rows(i).Item(0)
                 End If
             Next
@@ -274,9 +273,9 @@ Public Class VitalFactorsUI
                 Call CalcPrecentages_ColorCells()
 
             Else
-                ' When no row is left, the selector is hidden, and the message below names the
-                ' divisions that were searched.
-                ddlDateSelector.Visible = False
+                ' When no row is left, the message below names the divisions that were searched.
+                ' The selector stays while the user has divisions, so another month can be chosen.
+                ddlDateSelector.Visible = (sDivision <> "")
                 lblMessage.Text = "There is no vital factor data available for Division(s) " & sDivision & "."
                 ' The label is appended to the end of this control's Controls, so it renders
                 ' after the declared controls.

@@ -27,6 +27,14 @@ Public Class VitalFactors2Tests
         Assert.Equal({"Atlanta Goal 100", "Atlanta Actual 61", "Boston Goal 100", "Boston Actual 99"}, Rows())
     End Sub
 
+    <Fact> Public Sub AMonthWithoutTheUsersRowsKeepsTheSelectorForAnother()
+        browser.Open("?login=tgreen")
+        Assert.Contains("There is no vital factor data available for Division(s) Chicago Heights.", browser.Html)
+        Assert.Empty(Rows())
+        browser.PostBack("VitalFactors2Part$ctl01$ddlDateSelector", "VitalFactors2Part$ctl01$ddlDateSelector", "YTD - 2005")
+        Assert.Equal({"Chicago Heights Goal 100", "Chicago Heights Actual 70"}, Rows())
+    End Sub
+
     <Fact> Public Sub AUserWithoutDivisionsGetsTheNoDataMessage()
         browser.Open("?login=nodiv")
         Assert.Equal(2, Regex.Matches(browser.Html, "There is no vital factor data available for Division\(s\) \.").Count)

@@ -30,6 +30,16 @@ Public Class VitalFactorsTests
         Assert.Equal("61@Tomato", browser.Grid(GridId)(1)(3))
     End Sub
 
+    ''' <summary>tgreen's one division, Chicago Heights, has rows in YTD 2005 alone; Chicago's never show.</summary>
+    <Fact> Public Sub AMonthWithoutTheUsersRowsKeepsTheSelectorForAnother()
+        browser.Open("?login=tgreen")
+        Assert.Contains("There is no vital factor data available for Division(s) Chicago Heights.", browser.Html)
+        Assert.Empty(Rows())
+        Dim dropDown As String = browser.ControlName("ddlDateSelector")
+        browser.PostBack(dropDown, dropDown, "YTD - 2005")
+        Assert.Equal({"Chicago Heights Goal", "Chicago Heights Actual"}, Rows())
+    End Sub
+
     <Fact> Public Sub SortingDropsGoalsAndTogglesDirectionUntilShowGoals()
         browser.Open("?login=jsmith")
         browser.PostBack(browser.SortTarget("YTD_Monthly"))
