@@ -12,8 +12,8 @@ SITE=$ROOT/example/site
 dotnet build VitalFactorsPortal.sln
 # The web host loads the web parts' assemblies from bin/ and their views from /VitalFactorsPortalWP/.
 mkdir -p "$SITE/bin" "$SITE/VitalFactorsPortalWP"
-cp 002_VitalFactorsPortalWebParts/src/bin/Debug/net48/*.dll "$SITE/bin/"
-cp 002_VitalFactorsPortalWebParts/src/*.ascx "$SITE/VitalFactorsPortalWP/"
+cp VitalFactorsPortal.WebParts/bin/Debug/net48/*.dll "$SITE/bin/"
+cp VitalFactorsPortal.WebParts/*.ascx "$SITE/VitalFactorsPortalWP/"
 
 start_servers() {
     mkdir -p "$RUN/tmp"

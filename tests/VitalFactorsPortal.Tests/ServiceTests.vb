@@ -1,4 +1,4 @@
-' Through 001's client against the running service replacement (./build.sh test starts it).
+' Through the client library against the running service replacement (./build.sh test starts it).
 Imports System.Data
 Imports Xunit
 Imports VitalFactorsPortal.WebParts.VitalFactorsPortalWS
