@@ -110,7 +110,6 @@ Public Class VitalFactorsUI
 
     Private Sub Get_VitalFactors()
         Dim ws As VitalFactorsPortalWS.VitalFactorsPortalWS
-        Dim ds As DataSet
         Dim i, j As Integer
         Dim myDateText, sMonth, sYear As String
         Dim dsUserMonthYear As DataSet
@@ -304,7 +303,7 @@ Public Class VitalFactorsUI
     Private Sub CalcPrecentages_ColorCells()
 
         Dim percentageValue As Double
-        Dim i, j As Integer
+        Dim i As Integer
 
         Try
 
@@ -892,12 +891,8 @@ Public Class VitalFactorsUI
     Private Sub DoSort(ByVal dg As DataGrid, ByVal sSort As String, ByVal TableName As String)
 
         Dim myView As DataView
-        Dim oldExpr, OldDirection As String
 
         Call HandleSort(sSort)
-
-        oldExpr = ViewState("SortExpression").ToString()
-        OldDirection = ViewState("SortDirection").ToString()
 
         myView = _dataSource.Tables(TableName).DefaultView
         ' DataView.Sort takes "<column> <ASC|DESC>", for example "Division DESC". So the sort
